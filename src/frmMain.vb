@@ -178,6 +178,8 @@ Public Class frmMain
     End Sub
 
     Private Sub frmMain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        ' TreeNode.FullPath must match the paths cut from DirectoryInfo.FullName
+        tvStructure.PathSeparator = System.IO.Path.DirectorySeparatorChar
         ' Add the languages we support
         For Each lang As KeyValuePair(Of String, String) In ResourceFileStruct.GetLanguageLookup()
             Dim miLanguage As New ToolStripMenuItem(lang.Key & " - " & lang.Value, Nothing, AddressOf HandleAddLanguageMenuItemClick)

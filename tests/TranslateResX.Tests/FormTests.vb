@@ -1,0 +1,118 @@
+Imports System.Collections.Generic
+Imports System.IO
+
+''' <summary>
+''' Drives the real frmMain on a small project folder written to a temporary directory
+''' </summary>
+Public Class FormTests
+    Implements IDisposable
+
+    Private ReadOnly _Root As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+    Private ReadOnly _Form As New frmMain
+
+    Public Sub New()
+        WriteResX("Root.resx", "<data name=""Hello""><value>Hello world</value></data>")
+        WriteResX("App/Forms/Main.resx", "<data name=""Open""><value>Open the file</value></data><data name=""Save""><value>Save changes</value></data>")
+        WriteResX("App/Forms/Main.de.resx", "<data name=""Open""><value>Datei öffnen</value></data><data name=""Icon"" mimetype=""application/x-microsoft.net.object.bytearray.base64""><value>AAEC</value></data>")
+        WriteResX("App/Forms/Main.fr.resx", "<data name=""Open""><value>Ouvrir</value></data><data name=""Save""><value>Enregistrer</value></data>")
+        WriteResX("App/Forms/Other.resx", "<data name=""Close""><value>Close</value></data>")
+        WriteResX("App/Forms/Sub/Deep.resx", "<data name=""Quit""><value>Quit</value></data>")
+        WriteResX("App/Forms/Sub/Deep.de-CH.resx", "<data name=""Quit""><value>Beenden</value></data>")
+        WriteResX("Lib/Empty.resx", "")
+        _Form.Show()
+        _Form.lblProjectRootPath.Text = _Root
+        _Form.btnReload.PerformClick()
+    End Sub
+
+    Private Sub WriteResX(ByVal Name As String, ByVal Entries As String)
+        Dim FileName As String = Path.Combine(_Root, Name)
+        Directory.CreateDirectory(Path.GetDirectoryName(FileName))
+        File.WriteAllText(FileName, "<root><resheader name=""resmimetype""><value>text/microsoft-resx</value></resheader>" & Entries & "</root>")
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        _Form.Dispose()
+        Directory.Delete(_Root, True)
+    End Sub
+
+    Private Function NodePaths(ByVal Nodes As TreeNodeCollection) As List(Of String)
+        Dim Paths As New List(Of String)
+        For Each Node As TreeNode In Nodes
+            Paths.Add(Node.FullPath.Replace(Path.DirectorySeparatorChar, "/"c))
+            Paths.AddRange(NodePaths(Node.Nodes))
+        Next
+        Return Paths
+    End Function
+
+    Private Function FindNode(ByVal FullPath As String) As TreeNode
+        Return _Form.tvStructure.Nodes.Find("", True).FirstOrDefault(Function(N) N.FullPath = FullPath.Replace("/"c, Path.DirectorySeparatorChar))
+    End Function
+
+    Private Function GridRows() As List(Of String)
+        Return (From Row As DataGridViewRow In _Form.dgvTranslationGrid.Rows
+                Select String.Join("|", From Cell As DataGridViewCell In Row.Cells Select Cell.Value)).ToList()
+    End Function
+
+    <Fact>
+    Public Sub Reload_ShowsEachFolderOnceAndOneColumnPerLanguage()
+        Assert.Equal({"App", "App/Forms", "App/Forms/Main", "App/Forms/Other", "App/Forms/Sub", "App/Forms/Sub/Deep", "Root"}, NodePaths(_Form.tvStructure.Nodes))
+        Assert.Equal({"colKey", "colNeutralValue", "de", "de-CH", "fr"}, From Column As DataGridViewColumn In _Form.dgvTranslationGrid.Columns Select Column.Name)
+        Assert.Equal("DE" & vbNewLine & "German", _Form.dgvTranslationGrid.Columns("de").HeaderText)
+    End Sub
+
+    <Fact>
+    Public Sub SelectingResource_FillsGrid_SelectingFolder_ClearsIt()
+        _Form.tvStructure.SelectedNode = FindNode("App/Forms/Main")
+        Assert.Equal({"Open|Open the file|Datei öffnen||Ouvrir", "Save|Save changes|||Enregistrer"}, GridRows())
+        _Form.tvStructure.SelectedNode = FindNode("App/Forms")
+        Assert.Empty(GridRows())
+    End Sub
+
+    <Fact>
+    Public Sub EditedCells_AreWrittenByApplyChanges()
+        _Form.tvStructure.SelectedNode = FindNode("App/Forms/Main")
+        EditCell(1, "de", "Speichern")
+        EditCell(0, "de-CH", "Öffnen")
+        _Form.btnApplyToResX.PerformClick()
+
+        Dim German As XElement = XElement.Load(Path.Combine(_Root, "App/Forms/Main.de.resx"))
+        Assert.Equal({"Open=Datei öffnen", "Icon=AAEC", "Save=Speichern"}, From Data In German.<data> Select Data.@name & "=" & Data.<value>.Value)
+        Assert.Equal("application/x-microsoft.net.object.bytearray.base64", German.<data>(1).@mimetype)
+        Assert.Equal("Öffnen", XElement.Load(Path.Combine(_Root, "App/Forms/Main.de-CH.resx")).<data>.Single(Function(D) D.@name = "Open").<value>.Value)
+    End Sub
+
+    Private Sub EditCell(ByVal RowIndex As Integer, ByVal Language As String, ByVal Text As String)
+        _Form.dgvTranslationGrid.CurrentCell = _Form.dgvTranslationGrid.Rows(RowIndex).Cells(Language)
+        _Form.dgvTranslationGrid.BeginEdit(True)
+        _Form.dgvTranslationGrid.EditingControl.Text = Text
+        _Form.dgvTranslationGrid.EndEdit()
+    End Sub
+
+    <Fact>
+    Public Sub AddLanguage_AddsColumn_RemoveLanguage_RemovesOnlyLanguageColumns()
+        _Form.tvStructure.SelectedNode = FindNode("App/Forms/Main")
+        Dim Spanish As ToolStripItem = _Form.miAddLanguage.DropDownItems.Cast(Of ToolStripItem)().Single(Function(Item) Item.Tag = "es")
+        Spanish.PerformClick()
+        Assert.True(_Form.dgvTranslationGrid.Columns.Contains("es"))
+
+        OpenMenuOnCell(0, _Form.colKey.Index)
+        Assert.False(Spanish.Available)
+        Assert.False(_Form.miRemoveLanguage.Enabled)
+
+        OpenMenuOnCell(0, _Form.dgvTranslationGrid.Columns("es").Index)
+        Assert.True(_Form.miRemoveLanguage.Enabled)
+        _Form.miRemoveLanguage.PerformClick()
+        Assert.False(_Form.dgvTranslationGrid.Columns.Contains("es"))
+    End Sub
+
+    ''' <summary>Right-clicks a cell: the menu reads the mouse position when it opens</summary>
+    Private Sub OpenMenuOnCell(ByVal RowIndex As Integer, ByVal ColumnIndex As Integer)
+        _Form.mnuMenu.Close()
+        Dim CellBounds As Drawing.Rectangle = _Form.dgvTranslationGrid.GetCellDisplayRectangle(ColumnIndex, RowIndex, False)
+        Dim Center As New Drawing.Point(CellBounds.X + CellBounds.Width \ 2, CellBounds.Y + CellBounds.Height \ 2)
+        Cursor.Position = _Form.dgvTranslationGrid.PointToScreen(Center)
+        Application.DoEvents()
+        _Form.mnuMenu.Show(_Form.dgvTranslationGrid, Center)
+    End Sub
+
+End Class
