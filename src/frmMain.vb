@@ -262,6 +262,43 @@ Public Class frmMain
         Ref.TranslatedLanguagesResX(Language).Strings(Key) = Translation
     End Sub
 
+    Private Sub miCopyFromNeutralLanguage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miCopyFromNeutralLanguage.Click
+        FillSelectedLanguageCells(Function(NeutralText, Language) NeutralText)
+    End Sub
+
+    Private Sub miTranslateWithGoogle_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miTranslateWithGoogle.Click
+        Try
+            FillSelectedLanguageCells(AddressOf TranslateWithGoogle)
+        Catch ex As System.Net.WebException When ex.Response IsNot Nothing
+            ' The service tells what went wrong in its JSON answer
+            MsgBox(New System.IO.StreamReader(ex.Response.GetResponseStream()).ReadToEnd(), MsgBoxStyle.Exclamation)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Sets each selected language cell to GetText(neutral text of its row, language of its column),
+    ''' kept as if typed into the cell
+    ''' </summary>
+    Private Sub FillSelectedLanguageCells(ByVal GetText As Func(Of String, String, String))
+        For Each Cell As DataGridViewCell In dgvTranslationGrid.SelectedCells
+            If Cell.ColumnIndex > 1 Then
+                Cell.Value = GetText(dgvTranslationGrid.Rows(Cell.RowIndex).Cells(colNeutralValue.Index).Value, dgvTranslationGrid.Columns(Cell.ColumnIndex).Name)
+                dgvTranslationGrid_CellEndEdit(dgvTranslationGrid, New DataGridViewCellEventArgs(Cell.ColumnIndex, Cell.RowIndex))
+            End If
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Google Cloud Translation basic (v2): the address in the setting GoogleTranslateUrl holds the API key
+    ''' </summary>
+    Private Function TranslateWithGoogle(ByVal Text As String, ByVal Language As String) As String
+        Using Client As New System.Net.WebClient()
+            Client.Encoding = System.Text.Encoding.UTF8
+            Dim Json As String = Client.DownloadString(My.Settings.GoogleTranslateUrl & "&q=" & Uri.EscapeDataString(Text) & "&target=" & Uri.EscapeDataString(Language) & "&format=text")
+            Return New System.Web.Script.Serialization.JavaScriptSerializer().DeserializeObject(Json)("data")("translations")(0)("translatedText")
+        End Using
+    End Function
+
     Private Sub btnApplyToResX_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnApplyToResX.Click
         ' Every translated file is rewritten, edited or not. Neutral files are never written.
         For Each ResX_Ref As ResourceFileLanguageRef In _ResourceList.NeutralResXlist.Values

@@ -76,6 +76,18 @@ Namespace My
                 Me("LastProjectXML_File") = value
             End Set
         End Property
+
+        <Global.System.Configuration.UserScopedSettingAttribute(), _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(), _
+         Global.System.Configuration.DefaultSettingValueAttribute("https://translation.googleapis.com/language/translate/v2?key=")> _
+        Public Property GoogleTranslateUrl() As String
+            Get
+                Return CType(Me("GoogleTranslateUrl"), String)
+            End Get
+            Set(ByVal value As String)
+                Me("GoogleTranslateUrl") = value
+            End Set
+        End Property
     End Class
 End Namespace
 

@@ -1,4 +1,5 @@
 Imports System.Collections.Generic
+Imports System.Diagnostics
 Imports System.IO
 
 ''' <summary>
@@ -78,7 +79,7 @@ Public Class FormTests
         Dim German As XElement = XElement.Load(Path.Combine(_Root, "App/Forms/Main.de.resx"))
         Assert.Equal({"Open=Datei öffnen", "Icon=AAEC", "Save=Speichern"}, From Data In German.<data> Select Data.@name & "=" & Data.<value>.Value)
         Assert.Equal("application/x-microsoft.net.object.bytearray.base64", German.<data>(1).@mimetype)
-        Assert.Equal("Öffnen", XElement.Load(Path.Combine(_Root, "App/Forms/Main.de-CH.resx")).<data>.Single(Function(D) D.@name = "Open").<value>.Value)
+        Assert.Equal("Öffnen", ReadString("App/Forms/Main.de-CH.resx", "Open"))
     End Sub
 
     Private Sub EditCell(ByVal RowIndex As Integer, ByVal Language As String, ByVal Text As String)
@@ -103,6 +104,62 @@ Public Class FormTests
         Assert.True(_Form.miRemoveLanguage.Enabled)
         _Form.miRemoveLanguage.PerformClick()
         Assert.False(_Form.dgvTranslationGrid.Columns.Contains("es"))
+    End Sub
+
+    Private Sub SelectCells(ByVal ParamArray RowAndLanguage() As Object)
+        _Form.dgvTranslationGrid.ClearSelection()
+        For i As Integer = 0 To RowAndLanguage.Length - 1 Step 2
+            _Form.dgvTranslationGrid.Rows(RowAndLanguage(i)).Cells(RowAndLanguage(i + 1)).Selected = True
+        Next
+        OpenMenuOnCell(RowAndLanguage(0), _Form.dgvTranslationGrid.Columns(RowAndLanguage(1)).Index)
+    End Sub
+
+    Private Function ReadString(ByVal Name As String, ByVal Key As String) As String
+        Return XElement.Load(Path.Combine(_Root, Name)).<data>.Single(Function(D) D.@name = Key).<value>.Value
+    End Function
+
+    <Fact>
+    Public Sub CopyFromNeutralLanguage_FillsSelectedLanguageCells()
+        _Form.tvStructure.SelectedNode = FindNode("App/Forms/Main")
+        _Form.miAddLanguage.DropDownItems.Cast(Of ToolStripItem)().Single(Function(Item) Item.Tag = "es").PerformClick()
+        SelectCells(0, "es", 1, "es", 1, "de")
+        _Form.miCopyFromNeutralLanguage.PerformClick()
+        Assert.Equal({"Open|Open the file|Datei öffnen||Ouvrir|Open the file", "Save|Save changes|Save changes||Enregistrer|Save changes"}, GridRows())
+        _Form.btnApplyToResX.PerformClick()
+        Assert.Equal("Save changes", ReadString("App/Forms/Main.es.resx", "Save"))
+        Assert.Equal("Save changes", ReadString("App/Forms/Main.de.resx", "Save"))
+    End Sub
+
+    <Fact>
+    Public Sub TranslateWithGoogle_FillsSelectedCellsFromTheService()
+        Dim FreePort As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        FreePort.Start()
+        Dim Port As Integer = CType(FreePort.LocalEndpoint, Net.IPEndPoint).Port
+        FreePort.Stop()
+        Using Stub As Process = Process.Start("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "GoogleTranslateStub.exe") & """ " & Port)
+            Try
+                TranslateResX.My.MySettings.Default.GoogleTranslateUrl = "http://127.0.0.1:" & Port & "/language/translate/v2?key="
+                _Form.tvStructure.SelectedNode = FindNode("App/Forms/Main")
+                _Form.miAddLanguage.DropDownItems.Cast(Of ToolStripItem)().Single(Function(Item) Item.Tag = "es").PerformClick()
+                SelectCells(1, "es")
+                ' The stand-in needs a moment to start listening
+                For Attempt As Integer = 1 To 50
+                    Try
+                        Using New Net.Sockets.TcpClient("127.0.0.1", Port)
+                        End Using
+                        Exit For
+                    Catch ex As Net.Sockets.SocketException
+                        Threading.Thread.Sleep(200)
+                    End Try
+                Next
+                _Form.miTranslateWithGoogle.PerformClick()
+                Assert.Equal("Salva cambios", _Form.dgvTranslationGrid.Rows(1).Cells("es").Value)
+                _Form.btnApplyToResX.PerformClick()
+                Assert.Equal("Salva cambios", ReadString("App/Forms/Main.es.resx", "Save"))
+            Finally
+                Stub.Kill()
+            End Try
+        End Using
     End Sub
 
     ''' <summary>Right-clicks a cell: the menu reads the mouse position when it opens</summary>
