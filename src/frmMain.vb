@@ -16,13 +16,19 @@ Public Class frmMain
         Reload()
     End Sub
 
-    Private Sub Reload()
+    Private Sub Reload(Optional ByVal ProjectXML As XElement = Nothing)
         tvStructure.Nodes.Clear()
         ' Languages are rebuilt only from the translated files found. A column added from the menu
         ' but never edited is gone after a reload.
         _UsedLanguages.Clear()
         ' A new list is built from disk, so any edits not yet applied are dropped.
         _ResourceList = New SolutionResourceFileList(lblProjectRootPath.Text)
+        If ProjectXML IsNot Nothing Then
+            ' Saved translations go back in before the languages are gathered below
+            For Each Saved As XElement In ProjectXML.<String>
+                SetTranslation(_ResourceList.NeutralResXlist(Saved.@Resource), Saved.@Language, Saved.@Key, Saved.Value)
+            Next
+        End If
         Dim Res_Ref As KeyValuePair(Of String, ResourceFileLanguageRef)
         For Each Res_Ref In _ResourceList.NeutralResXlist
             ' Resources with no strings never get a tree node, so they cannot be edited or written
@@ -250,6 +256,10 @@ Public Class frmMain
         Dim Key As String = dgvTranslationGrid.Rows(e.RowIndex).Cells(colKey.Index).Value
         Dim Language As String = dgvTranslationGrid.Columns(e.ColumnIndex).Name
         Dim Translation As String = dgvTranslationGrid.Rows(e.RowIndex).Cells(e.ColumnIndex).Value
+        SetTranslation(Ref, Language, Key, Translation)
+    End Sub
+
+    Private Sub SetTranslation(ByVal Ref As ResourceFileLanguageRef, ByVal Language As String, ByVal Key As String, ByVal Translation As String)
         If Ref.TranslatedLanguagesResX.ContainsKey(Language) = False Then
             Dim FileName As String = Ref.NeutralLanguageResX.FileName
             ' "Strings.resx" with "de" becomes "Strings.de.resx". This relies on the name ending
@@ -298,6 +308,43 @@ Public Class frmMain
             Return New System.Web.Script.Serialization.JavaScriptSerializer().DeserializeObject(Json)("data")("translations")(0)("translatedText")
         End Using
     End Function
+
+    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
+        dlgOpenProjectXML.CheckFileExists = True
+        If dlgOpenProjectXML.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            LoadProjectXML(dlgOpenProjectXML.FileName)
+        End If
+    End Sub
+
+    Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
+        ' Saving may name a new file
+        dlgOpenProjectXML.CheckFileExists = False
+        If dlgOpenProjectXML.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            SaveProjectXML(dlgOpenProjectXML.FileName)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Writes the project root and every translated string held in memory, edits not yet applied included
+    ''' </summary>
+    Friend Sub SaveProjectXML(ByVal FileName As String)
+        Dim ProjectXML As XElement = <TranslateResX RootPath=<%= _ResourceList.RootDir %>>
+                                         <%= From Ref In _ResourceList.NeutralResXlist, Translation In Ref.Value.TranslatedLanguagesResX, Entry In Translation.Value.Strings
+                                             Select <String Resource=<%= Ref.Key %> Language=<%= Translation.Key %> Key=<%= Entry.Key %>><%= Entry.Value %></String> %>
+                                     </TranslateResX>
+        ProjectXML.Save(FileName)
+        My.Settings.LastProjectXML_File = FileName
+    End Sub
+
+    ''' <summary>
+    ''' Reloads the project root named in the file from disk and puts the saved translations back as edits
+    ''' </summary>
+    Friend Sub LoadProjectXML(ByVal FileName As String)
+        Dim ProjectXML As XElement = XElement.Load(FileName)
+        My.Settings.LastProjectXML_File = FileName
+        lblProjectRootPath.Text = ProjectXML.@RootPath
+        Reload(ProjectXML)
+    End Sub
 
     Private Sub btnApplyToResX_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnApplyToResX.Click
         ' Every translated file is rewritten, edited or not. Neutral files are never written.

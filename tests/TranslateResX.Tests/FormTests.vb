@@ -45,8 +45,8 @@ Public Class FormTests
         Return Paths
     End Function
 
-    Private Function FindNode(ByVal FullPath As String) As TreeNode
-        Return _Form.tvStructure.Nodes.Find("", True).FirstOrDefault(Function(N) N.FullPath = FullPath.Replace("/"c, Path.DirectorySeparatorChar))
+    Private Function FindNode(ByVal FullPath As String, Optional ByVal Form As frmMain = Nothing) As TreeNode
+        Return If(Form, _Form).tvStructure.Nodes.Find("", True).FirstOrDefault(Function(N) N.FullPath = FullPath.Replace("/"c, Path.DirectorySeparatorChar))
     End Function
 
     Private Function GridRows() As List(Of String)
@@ -160,6 +160,28 @@ Public Class FormTests
                 Stub.Kill()
             End Try
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub SavedEdits_AreLoadedByANewForm_AndAppliedThere()
+        _Form.tvStructure.SelectedNode = FindNode("App/Forms/Main")
+        EditCell(1, "de", "Speichern")
+        _Form.miAddLanguage.DropDownItems.Cast(Of ToolStripItem)().Single(Function(Item) Item.Tag = "es").PerformClick()
+        _Form.tvStructure.SelectedNode = FindNode("App/Forms/Other")
+        EditCell(0, "es", "Cerrar")
+        Dim ProjectFile As String = Path.Combine(_Root, "project.xml")
+        _Form.SaveProjectXML(ProjectFile)
+
+        Using Loaded As New frmMain
+            Loaded.Show()
+            Loaded.LoadProjectXML(ProjectFile)
+            Assert.Equal(_Root, Loaded.lblProjectRootPath.Text)
+            Loaded.tvStructure.SelectedNode = FindNode("App/Forms/Other", Loaded)
+            Assert.Equal("Cerrar", Loaded.dgvTranslationGrid.Rows(0).Cells("es").Value)
+            Loaded.btnApplyToResX.PerformClick()
+        End Using
+        Assert.Equal("Speichern", ReadString("App/Forms/Main.de.resx", "Save"))
+        Assert.Equal("Cerrar", ReadString("App/Forms/Other.es.resx", "Close"))
     End Sub
 
     ''' <summary>Right-clicks a cell: the menu reads the mouse position when it opens</summary>
