@@ -92,8 +92,7 @@ Public Class FormTests
     <Fact>
     Public Sub AddLanguage_AddsColumn_RemoveLanguage_RemovesOnlyLanguageColumns()
         _Form.tvStructure.SelectedNode = FindNode("App/Forms/Main")
-        Dim Spanish As ToolStripItem = _Form.miAddLanguage.DropDownItems.Cast(Of ToolStripItem)().Single(Function(Item) Item.Tag = "es")
-        Spanish.PerformClick()
+        Dim Spanish As ToolStripItem = AddLanguage("es")
         Assert.True(_Form.dgvTranslationGrid.Columns.Contains("es"))
 
         OpenMenuOnCell(0, _Form.colKey.Index)
@@ -105,6 +104,13 @@ Public Class FormTests
         _Form.miRemoveLanguage.PerformClick()
         Assert.False(_Form.dgvTranslationGrid.Columns.Contains("es"))
     End Sub
+
+    ''' <summary>Clicks the language in the grid's Add Language menu</summary>
+    Private Function AddLanguage(ByVal Language As String) As ToolStripItem
+        Dim Item As ToolStripItem = _Form.miAddLanguage.DropDownItems.Cast(Of ToolStripItem)().Single(Function(I) I.Tag = Language)
+        Item.PerformClick()
+        Return Item
+    End Function
 
     Private Sub SelectCells(ByVal ParamArray RowAndLanguage() As Object)
         _Form.dgvTranslationGrid.ClearSelection()
@@ -121,7 +127,7 @@ Public Class FormTests
     <Fact>
     Public Sub CopyFromNeutralLanguage_FillsSelectedLanguageCells()
         _Form.tvStructure.SelectedNode = FindNode("App/Forms/Main")
-        _Form.miAddLanguage.DropDownItems.Cast(Of ToolStripItem)().Single(Function(Item) Item.Tag = "es").PerformClick()
+        AddLanguage("es")
         SelectCells(0, "es", 1, "es", 1, "de")
         _Form.miCopyFromNeutralLanguage.PerformClick()
         Assert.Equal({"Open|Open the file|Datei öffnen||Ouvrir|Open the file", "Save|Save changes|Save changes||Enregistrer|Save changes"}, GridRows())
@@ -140,7 +146,7 @@ Public Class FormTests
             Try
                 TranslateResX.My.MySettings.Default.GoogleTranslateUrl = "http://127.0.0.1:" & Port & "/language/translate/v2?key="
                 _Form.tvStructure.SelectedNode = FindNode("App/Forms/Main")
-                _Form.miAddLanguage.DropDownItems.Cast(Of ToolStripItem)().Single(Function(Item) Item.Tag = "es").PerformClick()
+                AddLanguage("es")
                 SelectCells(1, "es")
                 ' The stand-in needs a moment to start listening
                 For Attempt As Integer = 1 To 50
@@ -166,7 +172,7 @@ Public Class FormTests
     Public Sub SavedEdits_AreLoadedByANewForm_AndAppliedThere()
         _Form.tvStructure.SelectedNode = FindNode("App/Forms/Main")
         EditCell(1, "de", "Speichern")
-        _Form.miAddLanguage.DropDownItems.Cast(Of ToolStripItem)().Single(Function(Item) Item.Tag = "es").PerformClick()
+        AddLanguage("es")
         _Form.tvStructure.SelectedNode = FindNode("App/Forms/Other")
         EditCell(0, "es", "Cerrar")
         Dim ProjectFile As String = Path.Combine(_Root, "project.xml")
