@@ -34,13 +34,12 @@ Public Class SolutionResourceFileList
         Return System.IO.Path.GetExtension(System.IO.Path.GetFileNameWithoutExtension(FileName)).TrimStart("."c)
     End Function
 
+    ''' <summary>Every culture name, read once; the invariant culture's empty name is left out, so a file without a language part is neutral</summary>
+    Private Shared ReadOnly CultureNames As New HashSet(Of String)((From Culture In System.Globalization.CultureInfo.GetCultures(System.Globalization.CultureTypes.AllCultures)
+                                                                     Where Culture.Name <> "" Select Culture.Name), StringComparer.OrdinalIgnoreCase)
+
     Private Shared Function IsCultureName(ByVal Name As String) As Boolean
-        ' The invariant culture's name is empty, and a file without a language part is neutral.
-        If Name = "" Then Return False
-        For Each Culture As System.Globalization.CultureInfo In System.Globalization.CultureInfo.GetCultures(System.Globalization.CultureTypes.AllCultures)
-            If String.Equals(Culture.Name, Name, StringComparison.OrdinalIgnoreCase) Then Return True
-        Next
-        Return False
+        Return CultureNames.Contains(Name)
     End Function
 
 End Class
