@@ -255,7 +255,8 @@ Public Class frmMain
         Dim Ref As ResourceFileLanguageRef = tvStructure.SelectedNode.Tag
         Dim Key As String = dgvTranslationGrid.Rows(e.RowIndex).Cells(colKey.Index).Value
         Dim Language As String = dgvTranslationGrid.Columns(e.ColumnIndex).Name
-        Dim Translation As String = dgvTranslationGrid.Rows(e.RowIndex).Cells(e.ColumnIndex).Value
+        ' A cleared cell holds DBNull, kept as an empty translation
+        Dim Translation As String = Convert.ToString(dgvTranslationGrid.Rows(e.RowIndex).Cells(e.ColumnIndex).Value)
         SetTranslation(Ref, Language, Key, Translation)
     End Sub
 
