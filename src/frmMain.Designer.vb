@@ -30,8 +30,8 @@ Partial Class frmMain
         Me.miCopyFromNeutralLanguage = New System.Windows.Forms.ToolStripMenuItem()
         Me.miTranslateWithGoogle = New System.Windows.Forms.ToolStripMenuItem()
         Me.btnApplyToResX = New System.Windows.Forms.Button()
-        Me.Button3 = New System.Windows.Forms.Button()
-        Me.Button4 = New System.Windows.Forms.Button()
+        Me.btnLoadProjectXML = New System.Windows.Forms.Button()
+        Me.btnSaveProjectXML = New System.Windows.Forms.Button()
         Me.tvStructure = New System.Windows.Forms.TreeView()
         Me.ilTreeView = New System.Windows.Forms.ImageList(Me.components)
         Me.SplitContainer1 = New System.Windows.Forms.SplitContainer()
@@ -91,25 +91,25 @@ Partial Class frmMain
         Me.btnApplyToResX.Text = "Apply Changes"
         Me.btnApplyToResX.UseVisualStyleBackColor = True
         '
-        'Button3
+        'btnLoadProjectXML
         '
-        Me.Button3.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
-        Me.Button3.Location = New System.Drawing.Point(12, 470)
-        Me.Button3.Name = "Button3"
-        Me.Button3.Size = New System.Drawing.Size(75, 23)
-        Me.Button3.TabIndex = 5
-        Me.Button3.Text = "Load"
-        Me.Button3.UseVisualStyleBackColor = True
+        Me.btnLoadProjectXML.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.btnLoadProjectXML.Location = New System.Drawing.Point(12, 470)
+        Me.btnLoadProjectXML.Name = "btnLoadProjectXML"
+        Me.btnLoadProjectXML.Size = New System.Drawing.Size(75, 23)
+        Me.btnLoadProjectXML.TabIndex = 5
+        Me.btnLoadProjectXML.Text = "Load"
+        Me.btnLoadProjectXML.UseVisualStyleBackColor = True
         '
-        'Button4
+        'btnSaveProjectXML
         '
-        Me.Button4.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
-        Me.Button4.Location = New System.Drawing.Point(93, 470)
-        Me.Button4.Name = "Button4"
-        Me.Button4.Size = New System.Drawing.Size(75, 23)
-        Me.Button4.TabIndex = 6
-        Me.Button4.Text = "Save"
-        Me.Button4.UseVisualStyleBackColor = True
+        Me.btnSaveProjectXML.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.btnSaveProjectXML.Location = New System.Drawing.Point(93, 470)
+        Me.btnSaveProjectXML.Name = "btnSaveProjectXML"
+        Me.btnSaveProjectXML.Size = New System.Drawing.Size(75, 23)
+        Me.btnSaveProjectXML.TabIndex = 6
+        Me.btnSaveProjectXML.Text = "Save"
+        Me.btnSaveProjectXML.UseVisualStyleBackColor = True
         '
         'tvStructure
         '
@@ -233,8 +233,8 @@ Partial Class frmMain
         Me.ClientSize = New System.Drawing.Size(844, 505)
         Me.Controls.Add(Me.SplitContainer1)
         Me.Controls.Add(Me.btnReload)
-        Me.Controls.Add(Me.Button4)
-        Me.Controls.Add(Me.Button3)
+        Me.Controls.Add(Me.btnSaveProjectXML)
+        Me.Controls.Add(Me.btnLoadProjectXML)
         Me.Controls.Add(Me.btnApplyToResX)
         Me.Controls.Add(Me.lblProjectRootPath)
         Me.Controls.Add(Me.btnOpenProjectRoot)
@@ -254,8 +254,8 @@ Partial Class frmMain
     Friend WithEvents miAddLanguage As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents miRemoveLanguage As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents btnApplyToResX As System.Windows.Forms.Button
-    Friend WithEvents Button3 As System.Windows.Forms.Button
-    Friend WithEvents Button4 As System.Windows.Forms.Button
+    Friend WithEvents btnLoadProjectXML As System.Windows.Forms.Button
+    Friend WithEvents btnSaveProjectXML As System.Windows.Forms.Button
     Friend WithEvents dlgSelectFolder As System.Windows.Forms.FolderBrowserDialog
     Friend WithEvents btnReload As System.Windows.Forms.Button
     Friend WithEvents SplitContainer1 As System.Windows.Forms.SplitContainer

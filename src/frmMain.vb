@@ -310,14 +310,14 @@ Public Class frmMain
         End Using
     End Function
 
-    Private Sub Button3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button3.Click
+    Private Sub btnLoadProjectXML_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLoadProjectXML.Click
         dlgOpenProjectXML.CheckFileExists = True
         If dlgOpenProjectXML.ShowDialog() = Windows.Forms.DialogResult.OK Then
             LoadProjectXML(dlgOpenProjectXML.FileName)
         End If
     End Sub
 
-    Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
+    Private Sub btnSaveProjectXML_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSaveProjectXML.Click
         ' Saving may name a new file
         dlgOpenProjectXML.CheckFileExists = False
         If dlgOpenProjectXML.ShowDialog() = Windows.Forms.DialogResult.OK Then
