@@ -212,7 +212,7 @@ Public Class frmMain
         Dim mp As Point = dgvTranslationGrid.PointToClient(MousePosition)
         Dim hti As DataGridView.HitTestInfo = dgvTranslationGrid.HitTest(mp.X, mp.Y)
         ' Only language columns can be removed, never Key or Neutral.
-        miRemoveLanguage.Enabled = hti.ColumnIndex > 1
+        miRemoveLanguage.Enabled = hti.ColumnIndex > colNeutralValue.Index
         If miRemoveLanguage.Enabled Then
             miRemoveLanguage.Tag = hti.ColumnIndex
         End If
@@ -233,7 +233,7 @@ Public Class frmMain
         miCopyFromNeutralLanguage.Enabled = False
         For Each row As DataGridViewRow In dgvTranslationGrid.Rows
             For Each cell As DataGridViewCell In row.Cells
-                If cell.ColumnIndex > 1 AndAlso cell.Selected Then
+                If cell.ColumnIndex > colNeutralValue.Index AndAlso cell.Selected Then
                     miTranslateWithGoogle.Enabled = True
                     miCopyFromNeutralLanguage.Enabled = True
                     Exit For
@@ -292,7 +292,7 @@ Public Class frmMain
     ''' </summary>
     Private Sub FillSelectedLanguageCells(ByVal GetText As Func(Of String, String, String))
         For Each Cell As DataGridViewCell In dgvTranslationGrid.SelectedCells
-            If Cell.ColumnIndex > 1 Then
+            If Cell.ColumnIndex > colNeutralValue.Index Then
                 Cell.Value = GetText(dgvTranslationGrid.Rows(Cell.RowIndex).Cells(colNeutralValue.Index).Value, dgvTranslationGrid.Columns(Cell.ColumnIndex).Name)
                 dgvTranslationGrid_CellEndEdit(dgvTranslationGrid, New DataGridViewCellEventArgs(Cell.ColumnIndex, Cell.RowIndex))
             End If
