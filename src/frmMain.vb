@@ -118,10 +118,8 @@ Public Class frmMain
         If RetNode Is Nothing Then
             RetNode = New TreeNode(DirInfo.Name, 0, 0)
             ParentNodes.Add(RetNode)
-            Return RetNode
-        Else
-            Return RetNode
         End If
+        Return RetNode
 
     End Function
 
@@ -151,8 +149,7 @@ Public Class frmMain
             Row.Cells(colNeutralValue.Index).Value = Entry.Value
             For i As Integer = 2 To dgvTranslationGrid.Columns.Count - 1
                 If ResX_Ref.TranslatedLanguagesResX.ContainsKey(dgvTranslationGrid.Columns(i).Name) Then
-                    Dim ResX_Struct As ResourceFileStruct = ResX_Ref.TranslatedLanguagesResX(dgvTranslationGrid.Columns(i).Name)
-                    Dim Strings As SortedDictionary(Of String, String) = ResX_Struct.Strings
+                    Dim Strings As SortedDictionary(Of String, String) = ResX_Ref.TranslatedLanguagesResX(dgvTranslationGrid.Columns(i).Name).Strings
                     ' Keys missing from a translation leave the cell empty.
                     If Strings.ContainsKey(Row.Cells(colKey.Index).Value) Then
                         Row.Cells(i).Value = Strings(Row.Cells(colKey.Index).Value)
